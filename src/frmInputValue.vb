@@ -11,6 +11,7 @@ Public Class frmInputValue
         None = 0
         [Integer] = 1
         [Decimal] = 2
+        All = 3
     End Enum
 
     ''' <summary>

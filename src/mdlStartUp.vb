@@ -37,6 +37,8 @@ Module mdlStartUp
 
       GetConfigurations()
 
+      clsIntermec.EnableScanner()
+
       Dim dlg As New frmSplashScreen
       ' Show the splash screen. Proceed if Ok pressed. 
       If dlg.ShowDialog() = DialogResult.OK Then
