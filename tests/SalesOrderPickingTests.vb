@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 Imports Valtatia.NexusMobilityAddon
 
 ''' <summary>
@@ -46,6 +47,50 @@ Public Class SalesOrderPickingTests
         Assert.Equal(0, clsDBSalesOrders.GetSalesOrders("SO1001", "", False).Rows.Count)
         Assert.True(CBool(clsDBSalesOrders.GetSalesOrders("SO1001", "", True).Rows(0)("IsPicked")))
         Assert.Equal("", clsDBSalesOrders.GetLockedBy(lngID))
+    End Sub
+
+    ''' <summary>
+    ''' Clicks Select on the search screen and closes the screen it opens, after calling whenOpen;
+    ''' returns that screen's type name (a message box's is MessageBoxForm).
+    ''' </summary>
+    Private Shared Function SelectAndClose(ByVal frmSearch As frmSOSearch, ByVal whenOpen As Action) As String
+        Dim strOpened As String = Nothing
+        Dim tmrClose As New Timer With {.Interval = 300}
+        AddHandler tmrClose.Tick, Sub()
+                                      For Each frmOpen As Form In Application.OpenForms
+                                          If frmOpen IsNot frmSearch Then
+                                              tmrClose.Stop()
+                                              strOpened = frmOpen.GetType().Name
+                                              whenOpen()
+                                              frmOpen.Close()
+                                              Exit For
+                                          End If
+                                      Next
+                                  End Sub
+        tmrClose.Start()
+        frmSearch.btnSelect.PerformClick()
+        tmrClose.Dispose()
+        Return strOpened
+    End Function
+
+    <Fact>
+    Public Sub AnOrderIsHeldByTheDeviceThatHasItOpenAndNotOpenedByAnother()
+        Dim lngID As Long = m_db.Execute("INSERT INTO SalesOrders (OrderNo, DebtorCode, DebtorName, IsPicked, IsActive) VALUES ('SO3001', 'JON01', 'Jones Ltd', 0, 1); SELECT @@Identity")
+        g_strDeviceName = "Device 1"
+        Using frmSearch As New frmSOSearch
+            frmSearch.Show()
+            frmSearch.txtSONo.Text = "SO3001"
+            frmSearch.btnSearch.PerformClick()
+
+            Dim strHeldWhileOpen As String = Nothing
+            Assert.Equal("frmSOPicking", SelectAndClose(frmSearch, Sub() strHeldWhileOpen = clsDBSalesOrders.GetLockedBy(lngID)))
+            Assert.Equal("Device 1", strHeldWhileOpen)
+            Assert.Equal("", clsDBSalesOrders.GetLockedBy(lngID))
+
+            clsDBSalesOrders.Update(lngID, New SqlParameter("@LockedBy", "Device 2"))
+            Assert.Equal("MessageBoxForm", SelectAndClose(frmSearch, Sub() Return))
+            Assert.Equal("Device 2", clsDBSalesOrders.GetLockedBy(lngID))
+        End Using
     End Sub
 
 End Class
