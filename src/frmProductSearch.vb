@@ -147,7 +147,6 @@ Public Class frmProductSearch
     Private Sub IniDataGridStyle()
         '****** ID *******
         DataGridTableStyle1.MappingName = "StockMasters"
-        gridView.TableStyles.Add(DataGridTableStyle1)
 
         '****** Details *******
         m_colDetails.HeaderText = ""
@@ -265,6 +264,10 @@ Public Class frmProductSearch
 
         ' Add the columns to the DataGridTableStyle 
         DataGridTableStyle1.GridColumnStyles.Add(m_colQtyOnHand)
+
+        ' Added last: when the grid already holds results, a style added without columns gets the
+        ' table's own columns, and adding these again would fail.
+        gridView.TableStyles.Add(DataGridTableStyle1)
     End Sub
 
     Private Sub ViewProductDetails(ByVal selectedRow As DataRow)
