@@ -44,7 +44,7 @@ Public Class frmStocktakeDetails
                     End If
                 End Using
             ElseIf dt.Rows.Count = 1 Then
-                CountItem(dt.Rows(0)("StockCode").ToString, strBarcode)
+                CountItem(dt.Rows(0), strBarcode)
             Else
                 MessageBox.Show("Unknown! This code does not exist.", "Error")
             End If
@@ -151,10 +151,16 @@ Public Class frmStocktakeDetails
         Dim drStocks() As DataRow = clsDBStockMasters.GetStockMasters(g_strWarehouseID, strStockCode).Select("StockCode='" & strStockCode.Replace("'", "''") & "'")
         If drStocks.Length = 0 Then
             MessageBox.Show("Unknown! This code does not exist.", "Error")
-            Exit Sub
+        Else
+            CountItem(drStocks(0), strBarcode)
         End If
-        Dim drStock As DataRow = drStocks(0)
+    End Sub
 
+    ''' <summary>
+    ''' The same, for a row GetStockMasters already returned for this device's warehouse.
+    ''' </summary>
+    Private Sub CountItem(ByVal drStock As DataRow, ByVal strBarcode As String)
+        Dim strStockCode As String = drStock("StockCode").ToString
         Dim drLines() As DataRow = m_dtData.Select("StockCode='" & strStockCode.Replace("'", "''") & "'")
         If drLines.Length > 0 Then
             clsDBStocktakeDetails.Update(CType(drLines(0)("ID"), Guid), New SqlParameter("@Quantity", CDec(drLines(0)("Quantity")) + 1))
