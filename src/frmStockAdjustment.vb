@@ -175,6 +175,7 @@ Public Class frmStockAdjustment
     Private Sub btnLookup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLookup.Click
         m_blnProductFound = False
 
+        DisableScanner()
         Using frm As New frmProductSearch(True)
             If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Me.lblStockCode.Text = frm.ProductCode
@@ -183,6 +184,7 @@ Public Class frmStockAdjustment
                 m_blnProductFound = True
             End If
         End Using
+        EnableScanner()
 
     End Sub
 
