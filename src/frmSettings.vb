@@ -126,7 +126,7 @@ Public Class frmSettings
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        If cboWarehouse.SelectedIndex = 0 Then
+        If cboWarehouse.SelectedIndex <= 0 Then
             MessageBox.Show("Please select a Warehouse!", "Information")
             Exit Sub
         End If
