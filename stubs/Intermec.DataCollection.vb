@@ -1,7 +1,8 @@
 ' Stand-in for the Intermec.DataCollection library of the handheld's barcode reader (a device that
 ' can't be had here). Only the members the program calls. After ThreadedRead(True), each line typed
-' on the program's standard input is one scan, raised as BarcodeRead from the reader's own thread
-' while ScannerEnable is True.
+' on the program's standard input is one scan. A background thread reads the lines and hands each
+' one to the thread that created the reader (through a hidden control made in the constructor),
+' where BarcodeRead is raised if ScannerEnable is True at that moment.
 Imports System.Threading
 
 Namespace Intermec.DataCollection
@@ -37,8 +38,11 @@ Namespace Intermec.DataCollection
 
         Private m_thread As Thread
         Private m_blnDisposed As Boolean
+        Private ReadOnly m_ctlOwnerThread As New Control
 
         Public Sub New(ByVal strDeviceName As String)
+            ' Reading Handle makes the hidden control's window on this thread.
+            Dim hWnd As IntPtr = m_ctlOwnerThread.Handle
         End Sub
 
         Public Sub ThreadedRead(ByVal blnStart As Boolean)
@@ -53,11 +57,17 @@ Namespace Intermec.DataCollection
             Dim strLine As String = Console.In.ReadLine()
             While strLine IsNot Nothing AndAlso Not m_blnDisposed
                 strLine = strLine.Trim()
-                If strLine.Length > 0 AndAlso ScannerEnable Then
-                    RaiseEvent BarcodeRead(Me, New BarcodeReadEventArgs(strLine))
+                If strLine.Length > 0 Then
+                    m_ctlOwnerThread.BeginInvoke(New Action(Of String)(AddressOf RaiseScan), strLine)
                 End If
                 strLine = Console.In.ReadLine()
             End While
+        End Sub
+
+        Private Sub RaiseScan(ByVal strLine As String)
+            If ScannerEnable AndAlso Not m_blnDisposed Then
+                RaiseEvent BarcodeRead(Me, New BarcodeReadEventArgs(strLine))
+            End If
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
