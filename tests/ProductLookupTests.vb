@@ -1,8 +1,9 @@
+Imports System.Windows.Forms
 Imports Valtatia.NexusMobilityAddon
 
 ''' <summary>
 ''' Product lookup, its warehouse list and synced time, label printing and stock adjustment, through
-''' the data classes the screens call.
+''' the data classes the screens call, and scans on the lookup and stock adjustment screens.
 ''' </summary>
 Public Class ProductLookupTests
     Implements IClassFixture(Of StandIn)
@@ -73,6 +74,47 @@ Public Class ProductLookupTests
     Public Sub StockAdjustmentKeepsTheSignedQuantity()
         Dim lngID As Long = clsDBStockAdjustments.Insert("11", "NUT8", -4, "", "damaged", DateTime.UtcNow, False)
         Assert.Equal(-4D, DirectCast(m_db.Execute("SELECT Quantity FROM StockAdjustments WHERE ID=@p0 AND StockCode='NUT8'", lngID), Decimal))
+    End Sub
+
+    <Fact>
+    Public Sub AScanOpensOneDetailsScreenThatTheNextScanChanges()
+        g_strWarehouseID = "11"
+        ' Each change in the details screens open (their codes, comma-separated) as the timer sees it.
+        Dim lstShown As New List(Of String) From {""}
+        Dim intTicks As Integer = 0
+        Dim intTickOnNut As Integer = 0
+        Using feed As New ScanFeed, frmSearch As New frmProductSearch, tmrWatch As New Timer With {.Interval = 100}
+            ' The timer scans and closes while the search waits in its own message loop, as it does
+            ' when the program runs; after 10 seconds it closes the screens whatever they show.
+            AddHandler tmrWatch.Tick, Sub()
+                                          Dim afrmDetails() As frmProductDetail = Application.OpenForms.OfType(Of frmProductDetail)().ToArray()
+                                          Dim strNow As String = String.Join(",", afrmDetails.Select(Function(f) f.lblStockCode.Text))
+                                          If strNow <> lstShown.Last() Then lstShown.Add(strNow)
+                                          intTicks += 1
+                                          If intTicks = 1 Then feed.Lines.Add("9300000000017")
+                                          If strNow = "BOLT8" AndAlso lstShown.Count = 2 Then feed.Lines.Add("9300000000024")
+                                          If intTickOnNut = 0 AndAlso strNow.Contains("NUT8") Then intTickOnNut = intTicks
+                                          If (intTickOnNut > 0 AndAlso intTicks > intTickOnNut + 4) OrElse intTicks > 100 Then
+                                              Array.ForEach(afrmDetails, Sub(f) f.Close())
+                                              If strNow = "" Then frmSearch.Close()
+                                          End If
+                                      End Sub
+            tmrWatch.Start()
+            frmSearch.ShowDialog()
+        End Using
+        Assert.Equal({"", "BOLT8", "NUT8", ""}, lstShown.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub StockAdjustmentTakesScansAgainAfterALookup()
+        g_strWarehouseID = "11"
+        Using feed As New ScanFeed, frm As New frmStockAdjustment
+            frm.Show()
+            Assert.IsType(Of frmProductSearch)(ClickAndClose(frm.btnLookup))
+            feed.Scan("9300000000024", Function() frm.lblStockCode.Text = "NUT8")
+            Assert.Equal("NUT8", frm.lblStockCode.Text)
+            Assert.Equal("-1", frm.txtQty.Text)
+        End Using
     End Sub
 
     <Fact>

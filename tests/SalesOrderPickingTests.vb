@@ -49,30 +49,6 @@ Public Class SalesOrderPickingTests
         Assert.Equal("", clsDBSalesOrders.GetLockedBy(lngID))
     End Sub
 
-    ''' <summary>
-    ''' Clicks Select on the search screen and closes the screen it opens, after calling whenOpen;
-    ''' returns that screen's type name (a message box's is MessageBoxForm).
-    ''' </summary>
-    Private Shared Function SelectAndClose(ByVal frmSearch As frmSOSearch, ByVal whenOpen As Action) As String
-        Dim strOpened As String = Nothing
-        Dim tmrClose As New Timer With {.Interval = 300}
-        AddHandler tmrClose.Tick, Sub()
-                                      For Each frmOpen As Form In Application.OpenForms
-                                          If frmOpen IsNot frmSearch Then
-                                              tmrClose.Stop()
-                                              strOpened = frmOpen.GetType().Name
-                                              whenOpen()
-                                              frmOpen.Close()
-                                              Exit For
-                                          End If
-                                      Next
-                                  End Sub
-        tmrClose.Start()
-        frmSearch.btnSelect.PerformClick()
-        tmrClose.Dispose()
-        Return strOpened
-    End Function
-
     <Fact>
     Public Sub AnOrderIsHeldByTheDeviceThatHasItOpenAndNotOpenedByAnother()
         Dim lngID As Long = m_db.Execute("INSERT INTO SalesOrders (OrderNo, DebtorCode, DebtorName, IsPicked, IsActive) VALUES ('SO3001', 'JON01', 'Jones Ltd', 0, 1); SELECT @@Identity")
@@ -83,12 +59,12 @@ Public Class SalesOrderPickingTests
             frmSearch.btnSearch.PerformClick()
 
             Dim strHeldWhileOpen As String = Nothing
-            Assert.Equal("frmSOPicking", SelectAndClose(frmSearch, Sub() strHeldWhileOpen = clsDBSalesOrders.GetLockedBy(lngID)))
+            Assert.Equal("frmSOPicking", ClickAndClose(frmSearch.btnSelect, Sub() strHeldWhileOpen = clsDBSalesOrders.GetLockedBy(lngID)).GetType().Name)
             Assert.Equal("Device 1", strHeldWhileOpen)
             Assert.Equal("", clsDBSalesOrders.GetLockedBy(lngID))
 
             clsDBSalesOrders.Update(lngID, New SqlParameter("@LockedBy", "Device 2"))
-            Assert.Equal("MessageBoxForm", SelectAndClose(frmSearch, Sub() Return))
+            Assert.Equal("MessageBoxForm", ClickAndClose(frmSearch.btnSelect).GetType().Name)
             Assert.Equal("Device 2", clsDBSalesOrders.GetLockedBy(lngID))
         End Using
     End Sub

@@ -1,6 +1,14 @@
+Imports System.Windows.Forms
 Imports Valtatia.NexusMobilityAddon
 
 Public Class SettingsTests
+    Implements IClassFixture(Of StandIn)
+
+    Private ReadOnly m_db As StandIn
+
+    Public Sub New(ByVal db As StandIn)
+        m_db = db
+    End Sub
 
     <Fact>
     Public Sub SavedSettingsAreWhatTheNextStartReads()
@@ -28,6 +36,25 @@ Public Class SettingsTests
         Dim strConn As String = clsMethods.BuildSQLConnectionString(objDetails)
         Assert.Equal("1450", clsMethods.GetSQLServerDetails(strConn).SQLPort)
         Assert.Equal("127.0.0.1,1450", New SqlClient.SqlConnectionStringBuilder(strConn).DataSource)
+    End Sub
+
+    <Fact>
+    Public Sub SaveIsRefusedUntilTheGeneralTabGivesAWarehouse()
+        m_db.Execute("INSERT INTO Warehouses (Warehouse, WarehouseName, IsActive) VALUES ('11', 'Main Store', 1), ('12', 'North', 1)")
+        g_AppSettings = New clsSettings
+        g_strWarehouseID = "12"
+        g_strDeviceModel = "Intermec"
+        Using frm As New frmSettings
+            frm.Show()
+            Assert.Equal("Information", ClickAndClose(frm.btnSave).Text)
+            Assert.Equal("Intermec", g_strDeviceModel)
+            Assert.Equal(DialogResult.None, frm.DialogResult)
+
+            frm.tabMain.SelectedIndex = 1
+            Assert.Equal("", ClickAndClose(frm.btnSave).Text)
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+            Assert.Equal("12", clsSettings.LoadSettings().WarehouseID)
+        End Using
     End Sub
 
 End Class

@@ -48,19 +48,6 @@ Public Class StocktakeTests
         Assert.True(clsDBStocktakes.CheckStocktakeExist(guidOther))
     End Sub
 
-    ''' <summary>
-    ''' Standard input for the barcode reader: each line added is read as one scan.
-    ''' </summary>
-    Private Class ScanFeed
-        Inherits IO.TextReader
-
-        Public ReadOnly Lines As New Concurrent.BlockingCollection(Of String)
-
-        Public Overrides Function ReadLine() As String
-            Return Lines.Take()
-        End Function
-    End Class
-
     Private Shared Function CountedQuantities(ByVal guidID As Guid) As String
         Return String.Join(" ", clsDBStocktakeDetails.GetStocktakeDetails(guidID).AsEnumerable().Select(Function(r) r("StockCode").ToString() & "=" & CDec(r("Quantity")).ToString("0")))
     End Function
@@ -72,31 +59,16 @@ Public Class StocktakeTests
         g_strWarehouseID = "11"
         Dim guidID As Guid = clsDBStocktakes.Insert("11", "", "WH-300", True, False, False, DateTime.UtcNow, Nothing)
 
-        Dim feed As New ScanFeed
-        Dim stdIn As IO.TextReader = Console.In
-        Console.SetIn(feed)
-        ' As the start does: the reader is made once and scans from standard input from then on.
-        clsIntermec.EnableScanner()
-        Try
-            Using frm As New frmStocktakeDetails(guidID, "WH-300", DateTime.UtcNow)
-                frm.Show()
-                For Each strScan As String In {"9300000000017", "9300000000017", "NUT8"}
-                    Dim strBefore As String = CountedQuantities(guidID)
-                    feed.Lines.Add(strScan)
-                    Dim dtUntil As DateTime = DateTime.Now.AddSeconds(10)
-                    While CountedQuantities(guidID) = strBefore AndAlso DateTime.Now < dtUntil
-                        Application.DoEvents()
-                        Threading.Thread.Sleep(50)
-                    End While
-                Next
-                Assert.Equal("BOLT8=2 NUT8=1", CountedQuantities(guidID))
-                Assert.Equal("2", frm.lblTotalRecord.Text)
-                Assert.Equal("A-02", clsDBStocktakeDetails.GetStocktakeDetails(guidID).Rows(1)("Location"))
-            End Using
-        Finally
-            clsIntermec.DisposeScanner()
-            Console.SetIn(stdIn)
-        End Try
+        Using feed As New ScanFeed, frm As New frmStocktakeDetails(guidID, "WH-300", DateTime.UtcNow)
+            frm.Show()
+            For Each strScan As String In {"9300000000017", "9300000000017", "NUT8"}
+                Dim strBefore As String = CountedQuantities(guidID)
+                feed.Scan(strScan, Function() CountedQuantities(guidID) <> strBefore)
+            Next
+            Assert.Equal("BOLT8=2 NUT8=1", CountedQuantities(guidID))
+            Assert.Equal("2", frm.lblTotalRecord.Text)
+            Assert.Equal("A-02", clsDBStocktakeDetails.GetStocktakeDetails(guidID).Rows(1)("Location"))
+        End Using
     End Sub
 
 End Class
