@@ -23,6 +23,8 @@ Public Class clsSettings
 
     Public DeviceName As String = "Device 1"
 
+    Public AdminPassword As String = "92270088"
+
     Public SQLConnectionString As String = "Data Source=127.0.0.1,1433; Initial Catalog=ValtatiaNexusMobilityAddon; " & _
                                            "User ID=sa; Password=<password>;"
 

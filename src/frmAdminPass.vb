@@ -5,7 +5,7 @@ Namespace Valtatia.NexusMobilityAddon
 ''' </summary>
 Public Class frmAdminPass
 
-  Public Sub New(Optional ByVal strAdminPass As String = "ADMIN_PASSWORD_PLACEHOLDER")
+  Public Sub New(ByVal strAdminPass As String)
 
     ' This call is required by the Windows Form Designer.
     InitializeComponent()

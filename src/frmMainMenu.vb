@@ -56,13 +56,14 @@ Public Class frmMainMenu
     End Sub
 
     Private Sub btnSettings_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSettings.Click
-        Using frmAdmin As New frmAdminPass("92270088")
+        Using frmAdmin As New frmAdminPass(g_AppSettings.AdminPassword)
             ' Settings open only when the password form returns OK; any other result goes straight
             ' back to the menu.
             Select Case frmAdmin.ShowDialog
                 Case DialogResult.OK
-                    Dim frmSettings As New frmSettings
-                    frmSettings.ShowDialog()
+                    Using frmSettings As New frmSettings
+                        frmSettings.ShowDialog()
+                    End Using
             End Select
         End Using
 

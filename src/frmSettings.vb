@@ -4,7 +4,7 @@ Namespace Valtatia.NexusMobilityAddon
 Public Class frmSettings
 
 #Region "Module-level Variables"
-
+    Private m_strSQLConnectionString As String = g_strSQLConnectionString
 
 #End Region
 
@@ -150,6 +150,10 @@ Public Class frmSettings
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
+        ' The General tab sets the connection string from the SQL Server tab; closing unsaved
+        ' puts back the one in use when the screen opened.
+        g_strSQLConnectionString = m_strSQLConnectionString
+        g_AppSettings.SQLConnectionString = m_strSQLConnectionString
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
@@ -227,11 +231,8 @@ Public Class frmSettings
             oSQLServerDetails.SQLUsername = txtDBUsername.Text
             oSQLServerDetails.SQLPassword = txtDBPassword.Text
 
-            ' Testing also replaces the in-memory global connection string, even if Save is never
-            ' pressed. g_AppSettings is unchanged until Save.
-            g_strSQLConnectionString = clsMethods.BuildSQLConnectionString(oSQLServerDetails)
-
-            oConnection = New SqlConnection(g_strSQLConnectionString)
+            ' Only Save changes the connection string that the program uses.
+            oConnection = New SqlConnection(clsMethods.BuildSQLConnectionString(oSQLServerDetails))
             oConnection.Open()
 
             MessageBox.Show("Connection Successful!", "Information")
@@ -284,8 +285,9 @@ Public Class frmSettings
             'general
             Try
                 ' Rebuild the global connection string from the SQL Server tab first, so it
-                ' matches what was typed there before the warehouse list is loaded. Every switch
-                ' to this tab reloads the list and resets the General fields from the globals.
+                ' matches what was typed there before the warehouse list is loaded; Close puts
+                ' it back. Every switch to this tab reloads the list and resets the General
+                ' fields from the globals.
                 SaveSQLServerSettings()
                 LoadGeneralSettings()
 

@@ -25,11 +25,7 @@ Friend Class ScanFeed
     ''' </summary>
     Public Sub Scan(ByVal strLine As String, ByVal blnDone As Func(Of Boolean))
         Lines.Add(strLine)
-        Dim dtUntil As DateTime = DateTime.Now.AddSeconds(10)
-        While Not blnDone() AndAlso DateTime.Now < dtUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        End While
+        WaitFor(blnDone)
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -41,29 +37,42 @@ End Class
 
 Friend Module Screens
 
-    ''' <summary>
-    ''' Clicks btn and closes the modal screen it opens once that is open, after calling whenOpen;
-    ''' returns that screen (a message box's type is MessageBoxForm), or Nothing when none opened.
-    ''' </summary>
     Function ClickAndClose(ByVal btn As Button, Optional ByVal whenOpen As Action = Nothing) As Form
-        Dim frmOwner As Form = btn.FindForm()
+        Return RunAndClose(btn.FindForm(), AddressOf btn.PerformClick, whenOpen)
+    End Function
+
+    ''' <summary>
+    ''' Runs actRun on frmOwner and closes each modal screen that opens meanwhile, the newest first,
+    ''' calling whenOpen once the first is open; returns that first screen (a message box's type is
+    ''' MessageBoxForm), or Nothing when none opened.
+    ''' </summary>
+    Function RunAndClose(ByVal frmOwner As Form, ByVal actRun As Action, Optional ByVal whenOpen As Action = Nothing) As Form
         Dim frmOpened As Form = Nothing
         Dim tmrClose As New Timer With {.Interval = 300}
         AddHandler tmrClose.Tick, Sub()
-                                      For Each frmOpen As Form In Application.OpenForms
-                                          If frmOpen IsNot frmOwner AndAlso frmOpen.Modal Then
-                                              tmrClose.Stop()
-                                              frmOpened = frmOpen
-                                              If whenOpen IsNot Nothing Then whenOpen()
-                                              frmOpen.Close()
-                                              Exit For
-                                          End If
-                                      Next
+                                      Dim frmTop As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f IsNot frmOwner AndAlso f.Modal)
+                                      If frmTop Is Nothing Then Return
+                                      If frmOpened Is Nothing Then
+                                          frmOpened = frmTop
+                                          If whenOpen IsNot Nothing Then whenOpen()
+                                      End If
+                                      frmTop.Close()
                                   End Sub
         tmrClose.Start()
-        btn.PerformClick()
+        actRun()
         tmrClose.Dispose()
         Return frmOpened
     End Function
+
+    ''' <summary>
+    ''' Runs the screens' messages until blnDone is True or 10 seconds pass.
+    ''' </summary>
+    Sub WaitFor(ByVal blnDone As Func(Of Boolean))
+        Dim dtUntil As DateTime = DateTime.Now.AddSeconds(10)
+        While Not blnDone() AndAlso DateTime.Now < dtUntil
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+    End Sub
 
 End Module

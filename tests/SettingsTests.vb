@@ -57,4 +57,37 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SettingsOpenWithThePasswordKeptInTheSettings()
+        g_AppSettings = New clsSettings With {.AdminPassword = "4321"}
+        Dim resPassword As DialogResult = DialogResult.None
+        Using frm As New frmMainMenu
+            frm.Show()
+            ClickAndClose(frm.btnSettings, Sub()
+                                               Dim frmPassword As frmAdminPass = Application.OpenForms.OfType(Of frmAdminPass)().First()
+                                               frmPassword.txtPassword.Text = "4321"
+                                               RunAndClose(frmPassword, AddressOf frmPassword.btnOk.PerformClick)
+                                               resPassword = frmPassword.DialogResult
+                                           End Sub)
+        End Using
+        Assert.Equal(DialogResult.OK, resPassword)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithoutSaveKeepsTheConnectionInUse()
+        Dim strConnection As String = g_strSQLConnectionString
+        g_AppSettings = New clsSettings With {.SQLConnectionString = strConnection}
+        Using frm As New frmSettings
+            frm.Show()
+            frm.txtDBName.Text = "Other"
+            ClickAndClose(frm.btnDBTestConnection)
+            Assert.Equal(strConnection, g_strSQLConnectionString)
+
+            Assert.Null(RunAndClose(frm, Sub() frm.tabMain.SelectedIndex = 1))
+            frm.btnClose.PerformClick()
+        End Using
+        Assert.Equal(strConnection, g_strSQLConnectionString)
+        Assert.Equal(strConnection, g_AppSettings.SQLConnectionString)
+    End Sub
+
 End Class
