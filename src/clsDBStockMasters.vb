@@ -25,9 +25,9 @@ Public Class clsDBStockMasters
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
             strSQL &= " WHERE sm.IsActive=1"
-            ' The warehouse filter is added only when strWarehouse compares greater than zero.
-            ' Otherwise rows from all warehouses are returned.
-            If strWarehouse > 0 Then
+            ' The warehouse filter is added for a code such as "WH3" or a number greater than zero.
+            ' A blank, "0" (the lookup's "All") or a lower number returns rows from all warehouses.
+            If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
                 strSQL &= " AND smd.Warehouse=@Warehouse"
             End If
             If (strEANBarcode.Trim.Length > 0) Then
@@ -42,7 +42,7 @@ Public Class clsDBStockMasters
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
                 Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    If strWarehouse > 0 Then
+                    If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
                         sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
                     End If
                     ' This test must stay the same as the one that builds the WHERE clause. A
@@ -80,7 +80,7 @@ Public Class clsDBStockMasters
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
             strSQL &= " WHERE sm.IsActive=1"
-            If strWarehouse > 0 Then
+            If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
                 strSQL &= " AND smd.Warehouse=@Warehouse"
             End If
             If (strEANBarcode.Trim.Length > 0) Then
@@ -94,7 +94,7 @@ Public Class clsDBStockMasters
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
                 Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    If strWarehouse > 0 Then
+                    If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
                         sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
                     End If
                     If (strEANBarcode.Trim.Length > 0) Then

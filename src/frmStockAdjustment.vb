@@ -126,11 +126,13 @@ Public Class frmStockAdjustment
     ''' The size comes from the argument and the sign comes from the mode. For example, 5 or -5
     ''' gives -5 in Deduct mode and 5 in Increase mode. Writing Text raises txtQty_TextChanged,
     ''' which calls this again; the value written already has the right sign, so it settles there.
+    ''' In Deduct mode the caret goes after the new text, so the next digit typed lands at the end.
     ''' </summary>
     Private Sub CalculateAdjQuantity(ByVal intAdjQty As Integer)
         intAdjQty = Math.Abs(intAdjQty)
         If m_blnDeduct = True Then
             Me.txtQty.Text = intAdjQty * -1
+            Me.txtQty.SelectionStart = Me.txtQty.Text.Length
         Else
             Me.txtQty.Text = intAdjQty
         End If

@@ -17,7 +17,7 @@ Public Class ProductLookupTests
             m_db.Execute("INSERT INTO StockMasters (StockCode, StockEANBarcode, StockTUN, StockDescription, IsActive) VALUES " &
                          "('BOLT8', '9300000000017', '19300000000014', 'Hex Bolt M8', 1), ('NUT8', '9300000000024', '', 'Hex Nut M8', 1), ('OLD', '9300000000031', '', 'Old Bolt', 0)")
             m_db.Execute("INSERT INTO StockMasterDetails (StockCode, Warehouse, Location, QtyOnHand, QtyAvailable, IsActive) VALUES " &
-                         "('BOLT8', '11', 'A-01', 10, 7.5, 1), ('BOLT8', '12', 'N-09', 4, 4, 1), ('NUT8', '11', 'A-02', 50, 50, 1), ('OLD', '11', 'Z-99', 1, 1, 1)")
+                         "('BOLT8', '11', 'A-01', 10, 7.5, 1), ('BOLT8', '12', 'N-09', 4, 4, 1), ('NUT8', '11', 'A-02', 50, 50, 1), ('OLD', '11', 'Z-99', 1, 1, 1), ('NUT8', 'WH3', 'Y-01', 5, 5, 1)")
         End If
     End Sub
 
@@ -38,6 +38,12 @@ Public Class ProductLookupTests
         Assert.Equal({"11", "12"}, dt.AsEnumerable().Select(Function(r) r("Warehouse").ToString()).ToArray())
         Assert.Equal("Details", dt.Rows(0)("ColumnDetails"))
         Assert.Equal(0, clsDBStockMasters.GetStockMasters("11", "OLD").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ABlankWarehouseGivesAllAndACodeWithLettersOnlyItsOwn()
+        Assert.Equal({"11", "12"}, clsDBStockMasters.GetStockMasters("", "BOLT8").AsEnumerable().Select(Function(r) r("Warehouse").ToString()).ToArray())
+        Assert.Equal({"Y-01"}, clsDBStockMasters.GetStockMasters("WH3", "", "nut").AsEnumerable().Select(Function(r) r("Location").ToString()).ToArray())
     End Sub
 
     <Fact>
@@ -114,6 +120,17 @@ Public Class ProductLookupTests
             feed.Scan("9300000000024", Function() frm.lblStockCode.Text = "NUT8")
             Assert.Equal("NUT8", frm.lblStockCode.Text)
             Assert.Equal("-1", frm.txtQty.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADeductionTypedDigitByDigitKeepsItsMinusInFront()
+        Using frm As New frmStockAdjustment
+            frm.Show()
+            frm.txtQty.SelectAll()
+            frm.txtQty.SelectedText = "2"
+            Assert.Null(RunAndClose(frm, Sub() frm.txtQty.SelectedText = "5"))
+            Assert.Equal("-25", frm.txtQty.Text)
         End Using
     End Sub
 
