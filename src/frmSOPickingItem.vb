@@ -155,9 +155,11 @@ Public Class frmSOPickingItem
                     clsDBSalesOrderDetails.Update(m_lngSODetailID, details.ToArray)
 
                     ' The new line starts from its own stored picked quantity. Rescanning the same
-                    ' line keeps the running count instead.
+                    ' line counts on from the quantity in the text box instead.
                     m_decPickedQty = clsMethods.ParseDecimal(strPickedQty)
                 End If
+            Else
+                m_decPickedQty = clsMethods.ParseDecimal(txtPickedQty.Text.Trim)
             End If
         End If
 

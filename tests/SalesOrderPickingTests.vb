@@ -50,6 +50,22 @@ Public Class SalesOrderPickingTests
     End Sub
 
     <Fact>
+    Public Sub RescanningALineCountsOnFromTheQuantityTyped()
+        m_db.Execute("INSERT INTO StockMasters (StockCode, StockEANBarcode, StockTUN, StockDescription, IsActive) VALUES ('WASH6', '9300000000048', '', 'Washer M6', 1)")
+        m_db.Execute("INSERT INTO StockMasterDetails (StockCode, Warehouse, Location, QtyOnHand, QtyAvailable, IsActive) VALUES ('WASH6', '11', 'A-03', 100, 100, 1)")
+        Dim lngID As Long = m_db.Execute("INSERT INTO SalesOrders (OrderNo, DebtorCode, DebtorName, IsPicked, IsActive) VALUES ('SO4001', 'SMI01', 'Smith Hardware', 0, 1); SELECT @@Identity")
+        m_db.Execute("INSERT INTO SalesOrderDetails (SalesOrderID, SalesOrderLineNo, Warehouse, StockCode, StockDescription, OrderedQty, PickQty, BackOrderedQty, PickedQty) VALUES (@p0, 1, '11', 'WASH6', 'Washer M6', 10, 10, 0, 0)", lngID)
+
+        Using feed As New ScanFeed, frm As New frmSOPickingItem(clsDBSalesOrderDetails.GetSalesOrderDetails(CInt(lngID)), 0, True)
+            frm.Show()
+            Assert.Equal("1.00", frm.txtPickedQty.Text)
+            frm.txtPickedQty.Text = "5"
+            feed.Scan("9300000000048", Function() frm.txtPickedQty.Text <> "5")
+            Assert.Equal("6.00", frm.txtPickedQty.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnOrderIsHeldByTheDeviceThatHasItOpenAndNotOpenedByAnother()
         Dim lngID As Long = m_db.Execute("INSERT INTO SalesOrders (OrderNo, DebtorCode, DebtorName, IsPicked, IsActive) VALUES ('SO3001', 'JON01', 'Jones Ltd', 0, 1); SELECT @@Identity")
         g_strDeviceName = "Device 1"
