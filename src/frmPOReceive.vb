@@ -420,9 +420,12 @@ Public Class frmPOReceive
                     aryParams.Add(New SqlParameter("@ReceivingQty", 0.0))
 
                     ' The receiving record carries this pass's quantity and a UTC timestamp. Lines
-                    ' written before an exception stay written.
+                    ' written before an exception stay written, and their rows here take the saved
+                    ' quantities, so pressing Finish again does not receive them twice.
                     clsDBPurchaseOrderReceivings.Insert(lngPOItemID, decReceivingQty, Date.UtcNow, False)
                     clsDBPurchaseOrderDetails.Update(lngPOItemID, aryParams.ToArray)
+                    dr.Item("ReceivedQty") = decReceivedQty
+                    dr.Item("ReceivingQty") = 0
                 Next
 
                 Dim aryPOParams As New List(Of SqlParameter)

@@ -110,7 +110,7 @@ Public Class frmPOReceiveItem
             'print label
             Try
                 ' The quantity is already saved by now. Any exception while queuing labels is
-                ' caught here, so the form still closes with OK.
+                ' shown and caught here, so the form still closes with OK.
                 If MessageBox.Show("Print Label?", "Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
 
                     Dim strInvalid As String = lblStockDesc.Text
@@ -137,6 +137,7 @@ RetryPrint:
                     End Using
                 End If
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error")
             End Try
 
             ' This is reached only after the update succeeds. An exception before this point shows

@@ -58,9 +58,34 @@ Public Class PurchaseOrderReceivingTests
         clsDBPurchaseOrders.Update(lngID, New SqlParameter("@IsExported", False), New SqlParameter("@IsPicked", True))
 
         Assert.Equal({10D, 5D}, clsDBPurchaseOrderDetails.GetPurchaseOrderDetails(CInt(lngID)).AsEnumerable().Select(Function(r) DirectCast(r("ReceivedQty"), Decimal)).ToArray())
-        Assert.Equal(3, CInt(m_db.Execute("SELECT COUNT(*) FROM PurchaseOrderRecevings")))
+        Assert.Equal(3, CInt(m_db.Execute("SELECT COUNT(*) FROM PurchaseOrderRecevings AS r INNER JOIN PurchaseOrderDetails AS pod ON r.PurchaseOrderDetailID=pod.ID WHERE pod.PurchaseOrderID=@p0", lngID)))
         Assert.Equal(0, clsDBPurchaseOrders.GetPurchaseOrders("PO2001", "", False).Rows.Count)
         Assert.True(CBool(clsDBPurchaseOrders.GetPurchaseOrders("PO2001", "", True).Rows(0)("IsPicked")))
+    End Sub
+
+    <Fact>
+    Public Sub FinishingAgainAfterAFailedWriteReceivesEachLineOnce()
+        Dim lngID As Long = m_db.Execute("INSERT INTO PurchaseOrders (OrderNo, SupplierCode, SupplierName, IsPicked, IsActive) VALUES ('PO2002', 'ACM', 'Acme Fasteners', 0, 1); SELECT @@Identity")
+        m_db.Execute("INSERT INTO PurchaseOrderDetails (PurchaseOrderID, PurchaseOrderLineNo, Warehouse, StockCode, StockDescription, Quantity, ReceivedQty, ReceivingQty, RemainingQty) VALUES " &
+                     "(@p0, 1, '11', 'BOLT8', 'Hex Bolt M8', 10, 0, 4, 6), (@p0, 2, '11', 'NUT8', 'Hex Nut M8', 5, 0, 2, 3)", lngID)
+        ' The second receiving record of this order fails to write, as on a dropped connection.
+        m_db.Execute("CREATE TRIGGER FailSecondReceiving BEFORE INSERT ON PurchaseOrderRecevings WHEN EXISTS " &
+                     "(SELECT 1 FROM PurchaseOrderRecevings AS r INNER JOIN PurchaseOrderDetails AS pod ON r.PurchaseOrderDetailID=pod.ID INNER JOIN PurchaseOrders AS po ON pod.PurchaseOrderID=po.ID WHERE po.OrderNo='PO2002') " &
+                     "BEGIN SELECT RAISE(ABORT, 'connection lost'); END")
+
+        Dim aobjLineIDs() As Object = clsDBPurchaseOrderDetails.GetPurchaseOrderDetails(CInt(lngID)).AsEnumerable().Select(Function(r) r("ID")).ToArray()
+        Dim fnReceivingsPerLine As Func(Of Integer()) = Function() aobjLineIDs.Select(Function(id) CInt(m_db.Execute("SELECT COUNT(*) FROM PurchaseOrderRecevings WHERE PurchaseOrderDetailID=@p0", id))).OrderBy(Function(i) i).ToArray()
+
+        Using frm As New frmPOReceive(CInt(lngID), "PO2002", "ACM", "Acme Fasteners", False)
+            frm.Show()
+            WaitFor(Function() frm.gridView.DataSource IsNot Nothing)
+            ClickAndClose(frm.btnFinish)
+            Assert.Equal({0, 1}, fnReceivingsPerLine())
+
+            m_db.Execute("DROP TRIGGER FailSecondReceiving")
+            ClickAndClose(frm.btnFinish)
+        End Using
+        Assert.Equal({1, 1}, fnReceivingsPerLine())
     End Sub
 
 End Class
