@@ -80,11 +80,10 @@ Public Class clsMethods
         End Try
     End Function
 
-    Public Shared Function ParseLong(ByVal strValue As String) As Integer
+    Public Shared Function ParseLong(ByVal strValue As String) As Long
         Try
             Dim lngValue As Long = Long.Parse(strValue)
-            ' A Long outside the Integer range throws here and is caught, so the result is 0.
-            Return CInt(lngValue)
+            Return lngValue
         Catch ex As Exception
             Return Nothing
         End Try

@@ -227,22 +227,19 @@ Module mdlSQLCE
 
     Try
 
-      Using conn As New SqlCeConnection(g_strConnectionString)
+      ' The connection and command stay open, because the result set reads and updates
+      ' through them.
+      Dim conn As New SqlCeConnection(g_strConnectionString)
 
-        conn.Open()
+      conn.Open()
 
-        Using cmd As SqlCeCommand = conn.CreateCommand()
-          cmd.CommandText = strSql
+      Dim cmd As SqlCeCommand = conn.CreateCommand()
+      cmd.CommandText = strSql
 
-          ' Enable the Scrollable and Updatable options 
-          ' for the SqlCeResultSet that is produced 
-          rs = cmd.ExecuteResultSet(ResultSetOptions.Scrollable Or _
-                                    ResultSetOptions.Updatable)
-
-        End Using
-        conn.Close()
-        conn.Dispose()
-      End Using
+      ' Enable the Scrollable and Updatable options 
+      ' for the SqlCeResultSet that is produced 
+      rs = cmd.ExecuteResultSet(ResultSetOptions.Scrollable Or _
+                                ResultSetOptions.Updatable)
 
     Catch ex As Exception
       MessageBox.Show(ex.Message)
@@ -334,6 +331,8 @@ Module mdlSQLCE
       ' Quotes in the name are doubled so it stays inside the string literal.
       Dim strSQL As String = "SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = '" & Replace(strTableName, "'", "''") & "'"
       ds = SQLCEReturnDataSet(strSQL)
+      ' A failed query has shown its message and gives no tables, so the table counts as missing.
+      If ds.Tables.Count = 0 Then Exit Function
 
       intTableCount = ds.Tables(0).Rows.Count
       ' Only exactly one matching row counts as present.
@@ -377,7 +376,7 @@ Module mdlSQLCE
     Try
 
       ' Nothing happens when the file or the table is missing.
-      If File.Exists(g_strDatabaseFile) And SQLCECheckTableExists(strTable, g_strConnectionString) Then
+      If File.Exists(g_strDatabaseFile) AndAlso SQLCECheckTableExists(strTable, g_strConnectionString) Then
 
         If (SQLCECheckTableExists(strTable, g_strConnectionString)) Then
 

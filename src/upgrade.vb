@@ -527,8 +527,8 @@ Public Class UpgradeField
                     TypeOf Me.DefaultValue Is Single OrElse _
                     TypeOf Me.DefaultValue Is Double OrElse _
                     TypeOf Me.DefaultValue Is Decimal Then
-                ' Numbers are written unquoted.
-                strFieldType &= " DEFAULT " & CStr(Me.DefaultValue)
+                ' Numbers are written unquoted, with a point for any decimals whatever the culture.
+                strFieldType &= " DEFAULT " & Convert.ToString(Me.DefaultValue, Globalization.CultureInfo.InvariantCulture)
 
             Else
                 ' Any other type is written unquoted as its CStr text.
@@ -606,7 +606,7 @@ Public Class UpgradeField
                     TypeOf Me.DefaultValue Is Single OrElse _
                     TypeOf Me.DefaultValue Is Double OrElse _
                     TypeOf Me.DefaultValue Is Decimal Then
-                strFieldType &= " DEFAULT " & CStr(Me.DefaultValue)
+                strFieldType &= " DEFAULT " & Convert.ToString(Me.DefaultValue, Globalization.CultureInfo.InvariantCulture)
 
             Else
                 strFieldType &= " DEFAULT " & CStr(Me.DefaultValue)
