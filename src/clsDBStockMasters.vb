@@ -12,6 +12,14 @@ Public Class clsDBStockMasters
 
 #Region "Select"
     ''' <summary>
+    ''' True when the lookups filter on strWarehouse: a code such as "WH3" or a number greater than
+    ''' zero. A blank, "0" (the lookup's "All") or a lower number returns rows from all warehouses.
+    ''' </summary>
+    Private Shared Function IsOneWarehouse(ByVal strWarehouse As String) As Boolean
+        Return strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0)
+    End Function
+
+    ''' <summary>
     ''' A non-blank strEANBarcode is tested against the EAN barcode, the stock code and the TUN, so
     ''' one scanned value finds the item by any of the three. A blank value returns every active
     ''' item.
@@ -25,9 +33,7 @@ Public Class clsDBStockMasters
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
             strSQL &= " WHERE sm.IsActive=1"
-            ' The warehouse filter is added for a code such as "WH3" or a number greater than zero.
-            ' A blank, "0" (the lookup's "All") or a lower number returns rows from all warehouses.
-            If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
+            If IsOneWarehouse(strWarehouse) Then
                 strSQL &= " AND smd.Warehouse=@Warehouse"
             End If
             If (strEANBarcode.Trim.Length > 0) Then
@@ -42,7 +48,7 @@ Public Class clsDBStockMasters
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
                 Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
+                    If IsOneWarehouse(strWarehouse) Then
                         sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
                     End If
                     ' This test must stay the same as the one that builds the WHERE clause. A
@@ -80,7 +86,7 @@ Public Class clsDBStockMasters
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
             strSQL &= " WHERE sm.IsActive=1"
-            If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
+            If IsOneWarehouse(strWarehouse) Then
                 strSQL &= " AND smd.Warehouse=@Warehouse"
             End If
             If (strEANBarcode.Trim.Length > 0) Then
@@ -94,7 +100,7 @@ Public Class clsDBStockMasters
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
                 Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    If strWarehouse <> "" AndAlso (Not IsNumeric(strWarehouse) OrElse strWarehouse > 0) Then
+                    If IsOneWarehouse(strWarehouse) Then
                         sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
                     End If
                     If (strEANBarcode.Trim.Length > 0) Then
