@@ -27,7 +27,7 @@ Public Class clsDBLabelPrintJobs
 					) As Long
 
     Dim sSQL As String
-    Dim gidInserted As Long
+    Dim lngIdentity As Long
 
     ' Each Nothing argument, including an empty Nullable, is sent as DBNull so the column receives
     ' NULL. An empty string is stored as an empty string.
@@ -55,14 +55,14 @@ Public Class clsDBLabelPrintJobs
 																				& ")"
 
       ' A new connection is opened for each call and closed before returning.
-      Using mTrans As New SqlConnection(g_strSQLConnectionString)
+      Using conn As New SqlConnection(g_strSQLConnectionString)
 
-        mTrans.Open()
+        conn.Open()
 
         ' INSERT the record into the [LabelPrintJobs] table.
         ' ------------------------------------------------------------
 
-        Using cmdSQL As New SqlCommand(sSQL, mTrans)
+        Using cmdSQL As New SqlCommand(sSQL, conn)
 
           If strStockCode Is Nothing Then
             cmdSQL.Parameters.Add("@StockCode", SqlDbType.NVarChar).Value = DBNull.Value
@@ -109,16 +109,16 @@ Public Class clsDBLabelPrintJobs
 
         ' @@IDENTITY belongs to the connection, so it has to run on the same open connection as
         ' the INSERT. The value comes back as a decimal and is narrowed to Long.
-        Using cmdSQL As New SqlCommand("SELECT @@Identity", mTrans)
+        Using cmdSQL As New SqlCommand("SELECT @@Identity", conn)
 
           ' Get the auto-generated key from the insert, so it can be returned to the caller.
           ' ---------------------------------------------------------------------------------
 
-          gidInserted = cmdSQL.ExecuteScalar()
+          lngIdentity = cmdSQL.ExecuteScalar()
 
         End Using
 
-        mTrans.Close()
+        conn.Close()
 
       End Using
 
@@ -130,7 +130,7 @@ Public Class clsDBLabelPrintJobs
 
     End Try
 
-    Return gidInserted
+    Return lngIdentity
 
   End Function
 

@@ -55,12 +55,12 @@ Public Class clsDBPurchaseOrderDetails
         Try
             Using conn As New SqlConnection(g_strSQLConnectionString)
                 conn.Open()
-                Using corrUpdate As New SqlCommand(strSQL, conn)
-                    corrUpdate.Parameters.Add("@ID", SqlDbType.BigInt).Value = lngID
+                Using comm As New SqlCommand(strSQL, conn)
+                    comm.Parameters.Add("@ID", SqlDbType.BigInt).Value = lngID
                     For Each spParam As SqlParameter In aspParams
-                        corrUpdate.Parameters.Add(spParam)
+                        comm.Parameters.Add(spParam)
                     Next
-                    corrUpdate.ExecuteNonQuery()
+                    comm.ExecuteNonQuery()
                 End Using
                 conn.Close()
             End Using

@@ -14,7 +14,6 @@ Public Class clsDBPurchaseOrders
     Public Shared Function GetPurchaseOrders(ByVal strPONo As String, ByVal strSupplierName As String, ByVal blnIncludeReceivedPO As Boolean) As DataTable
         Dim dt As DataTable = Nothing
         Try
-            Dim lstParams As New List(Of String)
             Dim sql As String
             sql = "SELECT po.ID, po.OrderNo, po.SupplierCode, po.SupplierName, po.DeliveryDate, po.DeliveryName, po.DeliveryAddress1, po.DeliveryAddress2, po.DeliveryAddress3, po.DeliverySuburb, po.DeliveryPostCode, po.IsPicked" & _
                   " FROM PurchaseOrders as po" & _
@@ -79,12 +78,12 @@ Public Class clsDBPurchaseOrders
         Try
             Using conn As New SqlConnection(g_strSQLConnectionString)
                 conn.Open()
-                Using corrUpdate As New SqlCommand(strSQL, conn)
-                    corrUpdate.Parameters.Add("@ID", SqlDbType.BigInt).Value = lngID
+                Using comm As New SqlCommand(strSQL, conn)
+                    comm.Parameters.Add("@ID", SqlDbType.BigInt).Value = lngID
                     For Each spParam As SqlParameter In aspParams
-                        corrUpdate.Parameters.Add(spParam)
+                        comm.Parameters.Add(spParam)
                     Next
-                    corrUpdate.ExecuteNonQuery()
+                    comm.ExecuteNonQuery()
                 End Using
                 conn.Close()
             End Using

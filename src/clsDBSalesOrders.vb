@@ -14,7 +14,6 @@ Public Class clsDBSalesOrders
 
         Dim dt As DataTable = Nothing
         Try
-            Dim lstParams As New List(Of String)
             Dim sql As String
             sql = "SELECT so.ID, so.OrderNo, so.DebtorCode, so.DebtorName, so.DeliveryDate, so.DeliveryName, so.DeliveryAddress1, so.DeliveryAddress2, so.DeliveryAddress3, so.DeliverySuburb, so.DeliveryPostCode, so.IsPicked" & _
                   " FROM SalesOrders as so" & _
@@ -110,12 +109,12 @@ Public Class clsDBSalesOrders
         Try
             Using conn As New SqlConnection(g_strSQLConnectionString)
                 conn.Open()
-                Using corrUpdate As New SqlCommand(strSQL, conn)
-                    corrUpdate.Parameters.Add("@ID", SqlDbType.BigInt).Value = lngID
+                Using comm As New SqlCommand(strSQL, conn)
+                    comm.Parameters.Add("@ID", SqlDbType.BigInt).Value = lngID
                     For Each spParam As SqlParameter In aspParams
-                        corrUpdate.Parameters.Add(spParam)
+                        comm.Parameters.Add(spParam)
                     Next
-                    corrUpdate.ExecuteNonQuery()
+                    comm.ExecuteNonQuery()
                 End Using
                 conn.Close()
             End Using

@@ -28,7 +28,6 @@ Public Class clsDBStockMasters
         Dim dtStockMasters As DataTable
 
         Try
-            Dim lstColumns As New List(Of String)
             Dim strSQL As String = "SELECT sm.StockCode, sm.StockEANBarcode, sm.StockTUN, smd.Location, sm.StockDescription, smd.QtyAvailable, smd.QtyOnHand, smd.Warehouse "
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
@@ -47,19 +46,19 @@ Public Class clsDBStockMasters
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
+                Using command As New SqlCommand(strSQL, connection)
                     If IsOneWarehouse(strWarehouse) Then
-                        sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
+                        command.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
                     End If
                     ' This test must stay the same as the one that builds the WHERE clause. A
                     ' placeholder without its parameter, or a parameter without its placeholder,
                     ' makes the command fail.
                     If (strEANBarcode.Trim.Length > 0) Then
-                        sdaAdapter.Parameters.Add(New SqlParameter("@StockEANBarcode", strEANBarcode))
-                        sdaAdapter.Parameters.Add(New SqlParameter("@StockCode", strEANBarcode))
+                        command.Parameters.Add(New SqlParameter("@StockEANBarcode", strEANBarcode))
+                        command.Parameters.Add(New SqlParameter("@StockCode", strEANBarcode))
                     End If
 
-                    Using adapter As New SqlDataAdapter(sdaAdapter)
+                    Using adapter As New SqlDataAdapter(command)
                         dtStockMasters = New DataTable("StockMasters")
                         adapter.Fill(dtStockMasters)
                     End Using
@@ -81,7 +80,6 @@ Public Class clsDBStockMasters
         Dim dtStockMasters As DataTable
 
         Try
-            Dim lstColumns As New List(Of String)
             Dim strSQL As String = "SELECT 'Details' as  [ColumnDetails], sm.StockCode, sm.StockEANBarcode, sm.StockTUN, sm.StockDescription, smd.Location, smd.QtyAvailable, smd.QtyOnHand, smd.Warehouse "
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
@@ -99,21 +97,21 @@ Public Class clsDBStockMasters
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
+                Using command As New SqlCommand(strSQL, connection)
                     If IsOneWarehouse(strWarehouse) Then
-                        sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
+                        command.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
                     End If
                     If (strEANBarcode.Trim.Length > 0) Then
-                        sdaAdapter.Parameters.Add(New SqlParameter("@StockEANBarcode", strEANBarcode))
-                        sdaAdapter.Parameters.Add(New SqlParameter("@StockCode", strEANBarcode))
+                        command.Parameters.Add(New SqlParameter("@StockEANBarcode", strEANBarcode))
+                        command.Parameters.Add(New SqlParameter("@StockCode", strEANBarcode))
                     End If
                     If (strDesc.Trim.Length > 0) Then
                         ' Wrapping the text in % makes a contains-match, so "bolt" matches "Hex
                         ' Bolt M8". A % or _ typed by the user also acts as a wildcard.
-                        sdaAdapter.Parameters.Add(New SqlParameter("@StockDescription", "%" & strDesc & "%"))
+                        command.Parameters.Add(New SqlParameter("@StockDescription", "%" & strDesc & "%"))
                     End If
 
-                    Using adapter As New SqlDataAdapter(sdaAdapter)
+                    Using adapter As New SqlDataAdapter(command)
                         dtStockMasters = New DataTable("StockMasters")
                         adapter.Fill(dtStockMasters)
                     End Using
@@ -131,16 +129,15 @@ Public Class clsDBStockMasters
     ''' Matches the stock code exactly and never tests EAN or TUN. Here the warehouse is an Int32,
     ''' so 0 or a negative value means all warehouses.
     ''' </summary>
-    Public Shared Function GetStockMastersByCode(ByVal strWarehouse As Int32, ByVal strStockCode As String) As DataTable
+    Public Shared Function GetStockMastersByCode(ByVal intWarehouse As Int32, ByVal strStockCode As String) As DataTable
         Dim dtStockMasters As DataTable
 
         Try
-            Dim lstColumns As New List(Of String)
             Dim strSQL As String = "SELECT sm.StockCode, sm.StockEANBarcode, sm.StockTUN, sm.StockDescription, smd.Location, smd.QtyAvailable, smd.QtyOnHand, smd.Warehouse "
             strSQL &= " FROM StockMasters AS sm"
             strSQL &= " INNER JOIN StockMasterDetails AS smd ON sm.StockCode=smd.StockCode"
             strSQL &= " WHERE sm.IsActive=1"
-            If strWarehouse > 0 Then
+            If intWarehouse > 0 Then
                 strSQL &= " AND smd.Warehouse=@Warehouse"
             End If
             If (strStockCode.Trim.Length > 0) Then
@@ -150,15 +147,15 @@ Public Class clsDBStockMasters
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    If strWarehouse > 0 Then
-                        sdaAdapter.Parameters.Add(New SqlParameter("@Warehouse", strWarehouse))
+                Using command As New SqlCommand(strSQL, connection)
+                    If intWarehouse > 0 Then
+                        command.Parameters.Add(New SqlParameter("@Warehouse", intWarehouse))
                     End If
                     If (strStockCode.Trim.Length > 0) Then
-                        sdaAdapter.Parameters.Add(New SqlParameter("@StockCode", strStockCode))
+                        command.Parameters.Add(New SqlParameter("@StockCode", strStockCode))
                     End If
 
-                    Using adapter As New SqlDataAdapter(sdaAdapter)
+                    Using adapter As New SqlDataAdapter(command)
                         dtStockMasters = New DataTable("StockMasters")
                         adapter.Fill(dtStockMasters)
                     End Using

@@ -62,9 +62,9 @@ Public Class clsDBStocktakeDetails
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    sdaAdapter.Parameters.Add(New SqlParameter("@StocktakeID", guidStocktakeID))
-                    Using adapter As New SqlDataAdapter(sdaAdapter)
+                Using command As New SqlCommand(strSQL, connection)
+                    command.Parameters.Add(New SqlParameter("@StocktakeID", guidStocktakeID))
+                    Using adapter As New SqlDataAdapter(command)
                         dtResults = New DataTable("tbStocktakeDetails")
                         adapter.Fill(dtResults)
                     End Using
@@ -163,13 +163,13 @@ Public Class clsDBStocktakeDetails
         Dim strSQL As String
 
         Try
-            For Each aspParam As SqlParameter In aspParams
+            For Each spParam As SqlParameter In aspParams
                 ' This exception is not a SqlException, so the Catch below lets it reach the
                 ' caller unwrapped.
-                If Not aspParam.ParameterName.StartsWith("@") Then
-                    Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " + aspParam.ParameterName)
+                If Not spParam.ParameterName.StartsWith("@") Then
+                    Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " + spParam.ParameterName)
                 End If
-                lstColumns.Add("[" + aspParam.ParameterName.TrimStart("@"c) + "] = " + aspParam.ParameterName)
+                lstColumns.Add("[" + spParam.ParameterName.TrimStart("@"c) + "] = " + spParam.ParameterName)
             Next
             ' With no parameters the SET list is empty and the statement fails when executed.
             strSQL = "UPDATE [StocktakeDetails] SET " + String.Join(", ", lstColumns.ToArray()) + " WHERE [ID] = @ID"
@@ -181,11 +181,11 @@ Public Class clsDBStocktakeDetails
                     ' @ID is reserved for the row key. A caller parameter named @ID would add a
                     ' second @ID and break the command.
                     command.Parameters.Add("@ID", SqlDbType.UniqueIdentifier).Value = guidID
-                    For Each aspParam As SqlParameter In aspParams
+                    For Each spParam As SqlParameter In aspParams
                         ' The caller's SqlParameter objects are attached to this command. A
                         ' parameter already held by another command's collection is rejected, so
                         ' fresh parameters are needed on each call.
-                        command.Parameters.Add(aspParam)
+                        command.Parameters.Add(spParam)
                     Next
                     ' An ID with no matching row updates nothing and raises no error.
                     command.ExecuteNonQuery()

@@ -63,13 +63,13 @@ Public Class clsDBStocktakes
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
+                Using command As New SqlCommand(strSQL, connection)
                     If strReference.Trim.Length > 0 Then
                         ' Matches the reference anywhere in the text, so "17" also matches
                         ' "WH-170".
-                        sdaAdapter.Parameters.Add(New SqlParameter("@Reference", "%" + strReference + "%"))
+                        command.Parameters.Add(New SqlParameter("@Reference", "%" + strReference + "%"))
                     End If
-                    Using adapter As New SqlDataAdapter(sdaAdapter)
+                    Using adapter As New SqlDataAdapter(command)
                         dtStocktakes = New DataTable("tbStocktakes")
                         adapter.Fill(dtStocktakes)
                     End Using
@@ -167,13 +167,13 @@ Public Class clsDBStocktakes
         Dim strSQL As String
 
         Try
-            For Each aspParam As SqlParameter In aspParams
+            For Each spParam As SqlParameter In aspParams
                 ' A name without @ would leave the SQL text unbound, so it is rejected before the
                 ' database is touched. This exception passes through unwrapped.
-                If Not aspParam.ParameterName.StartsWith("@") Then
-                    Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " + aspParam.ParameterName)
+                If Not spParam.ParameterName.StartsWith("@") Then
+                    Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " + spParam.ParameterName)
                 End If
-                lstColumns.Add("[" + aspParam.ParameterName.TrimStart("@"c) + "] = " + aspParam.ParameterName)
+                lstColumns.Add("[" + spParam.ParameterName.TrimStart("@"c) + "] = " + spParam.ParameterName)
             Next
             strSQL = "UPDATE [Stocktakes] SET " + String.Join(", ", lstColumns.ToArray()) + " WHERE [ID] = @ID"
 
@@ -184,8 +184,8 @@ Public Class clsDBStocktakes
                     ' @ID is reserved for the key. A caller parameter named @ID would duplicate it
                     ' and make the command fail.
                     command.Parameters.Add("@ID", SqlDbType.UniqueIdentifier).Value = guidID
-                    For Each aspParam As SqlParameter In aspParams
-                        command.Parameters.Add(aspParam)
+                    For Each spParam As SqlParameter In aspParams
+                        command.Parameters.Add(spParam)
                     Next
                     ' An unknown ID updates nothing and raises no error. With no parameters at
                     ' all, the empty SET list makes the statement fail.

@@ -15,17 +15,16 @@ Public Class clsDBTransactionFiles
         Dim dtProcessedTime As DateTime = Nothing
 
         Try
-            Dim lstColumns As New List(Of String)
             Dim strSQL As String = "SELECT Top 1 DateProcessed FROM [TransactionFiles] WHERE IsProcessed=1 AND [TransactionFileName] LIKE @TableName "
             strSQL &= " ORDER BY [DateProcessed] DESC"
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
+                Using command As New SqlCommand(strSQL, connection)
                     ' The trailing % turns this into a prefix match, so "Stock" also matches
                     ' "StockMasters_01". Any % or _ inside strTableName also acts as a wildcard.
-                    sdaAdapter.Parameters.Add(New SqlParameter("@TableName", strTableName + "%"))
-                    Dim obj As Object = sdaAdapter.ExecuteScalar()
+                    command.Parameters.Add(New SqlParameter("@TableName", strTableName + "%"))
+                    Dim obj As Object = command.ExecuteScalar()
                     ' ExecuteScalar gives Nothing when no row matches and DBNull when
                     ' DateProcessed is null. Both cases leave the default value in place.
                     If Not obj Is Nothing Then

@@ -16,14 +16,13 @@ Public Class clsDBWarehouses
         Dim dtWarehouses As DataTable
 
         Try
-            Dim lstColumns As New List(Of String)
             Dim strSQL As String = "SELECT Warehouse, (Warehouse + ' - ' + [WarehouseName]) as [WarehouseFullname] FROM Warehouses WHERE IsActive=1"
             strSQL &= " ORDER BY Warehouse"
 
             Using connection As New SqlConnection(g_strSQLConnectionString)
                 connection.Open()
-                Using sdaAdapter As New SqlCommand(strSQL, connection)
-                    Using adapter As New SqlDataAdapter(sdaAdapter)
+                Using command As New SqlCommand(strSQL, connection)
+                    Using adapter As New SqlDataAdapter(command)
                         dtWarehouses = New DataTable("Warehouses")
                         adapter.Fill(dtWarehouses)
                     End Using
