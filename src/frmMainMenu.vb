@@ -11,12 +11,12 @@ Public Class frmMainMenu
     End Sub
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
-        Dim blnResult As DialogResult
+        Dim dlgResult As DialogResult
 
         'Confirmation to exit the application
-        blnResult = MessageBox.Show("Are you sure you want to exit?", "Exiting...", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+        dlgResult = MessageBox.Show("Are you sure you want to exit?", "Exiting...", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
         ' Yes is the default button, so pressing Enter confirms the exit.
-        If blnResult = DialogResult.Yes Then
+        If dlgResult = DialogResult.Yes Then
             ' The scanner is released before Application.Exit, and only after Yes; No leaves the
             ' app and scanner running.
             Call clsIntermec.DisposeScanner()

@@ -11,7 +11,7 @@ Public Class frmPOReceiveItem
     Private m_decReceivingQty As Decimal
     Private m_decRemainingQty As Decimal
     Private m_strNotes As String
-    Private m_lngSODetailID As Long = -1
+    Private m_lngPODetailID As Long = -1
     Private m_strPONumber As String = ""
     Private m_strStockCode As String = ""
     Private m_strStockEANCode As String = ""
@@ -46,7 +46,7 @@ Public Class frmPOReceiveItem
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        m_lngSODetailID = lngPODetailID
+        m_lngPODetailID = lngPODetailID
 
         m_decOrderQty = decOrderedQty
         m_decRemainingQty = decRemainingQty
@@ -68,7 +68,7 @@ Public Class frmPOReceiveItem
 
     End Sub
 
-    Private Sub frmProductView_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPOReceiveItem_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The prefilled quantity is selected so that typing replaces it.
         txtReceivingQty.Focus()
         txtReceivingQty.SelectAll()
@@ -81,16 +81,16 @@ Public Class frmPOReceiveItem
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             Dim parameters As List(Of SqlParameter)
-            Dim strReceivedQty As String = txtReceivingQty.Text.Trim
+            Dim strReceivingQty As String = txtReceivingQty.Text.Trim
 
-            m_decReceivingQty = clsMethods.ParseDecimal(strReceivedQty)
+            m_decReceivingQty = clsMethods.ParseDecimal(strReceivingQty)
             ' Remaining is recalculated from the ordered and previously received quantities, not
             ' taken from the value passed in. For example, ordered 10 and received 4 give -1 when
             ' receiving 7, which is rejected, and 0 when receiving 6, which is accepted.
             m_decRemainingQty = m_decOrderQty - m_decReceivedQty - m_decReceivingQty
 
             'Check Input - Receiving Qty
-            If strReceivedQty.Length = 0 Then
+            If strReceivingQty.Length = 0 Then
                 MessageBox.Show("Please enter receiving Quantity!", "Error")
                 Exit Sub
             ElseIf m_decRemainingQty < 0 Then
@@ -105,7 +105,7 @@ Public Class frmPOReceiveItem
             parameters.Add(New SqlParameter("@RemainingQty", m_decRemainingQty))
 
             'update record 
-            clsDBPurchaseOrderDetails.Update(m_lngSODetailID, parameters.ToArray)
+            clsDBPurchaseOrderDetails.Update(m_lngPODetailID, parameters.ToArray)
 
             'print label
             Try
@@ -113,14 +113,14 @@ Public Class frmPOReceiveItem
                 ' shown and caught here, so the form still closes with OK.
                 If MessageBox.Show("Print Label?", "Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
 
-                    Dim strInvalid As String = lblStockDesc.Text
-                    strInvalid = strInvalid & vbNewLine & vbNewLine
-                    strInvalid = strInvalid & "How many labels you want to print out?"
+                    Dim strMessagePrompt As String = lblStockDesc.Text
+                    strMessagePrompt = strMessagePrompt & vbNewLine & vbNewLine
+                    strMessagePrompt = strMessagePrompt & "How many labels you want to print out?"
 ' Answering No to the confirmation comes back here to ask for the count again. Cancelling the
 ' input or entering 0 leaves without queuing a job.
 RetryPrint:
                     ' The label count defaults to the receiving quantity as an integer.
-                    Using frm As New frmInputValue(strInvalid, clsMethods.ParseInteger(m_decReceivingQty.ToString), True, frmInputValue.NumericType.Integer)
+                    Using frm As New frmInputValue(strMessagePrompt, clsMethods.ParseInteger(m_decReceivingQty.ToString), True, frmInputValue.NumericType.Integer)
                         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
                             Dim intLabelQty As Integer = CInt(frm.InputValue)
                             If intLabelQty > 0 Then

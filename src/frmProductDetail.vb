@@ -97,9 +97,9 @@ Public Class frmProductDetail
         Dim strQtyAvailable As String = m_selectedRow("QtyAvailable").ToString()
 
         Dim decQtyOnHand As Decimal = clsMethods.ParseDecimal(strQtyOnHand)
-        Dim decQtyAvaiable As Decimal = clsMethods.ParseDecimal(strQtyAvailable)
+        Dim decQtyAvailable As Decimal = clsMethods.ParseDecimal(strQtyAvailable)
         ' Allocated is on hand minus available, e.g. 10 - 7.5 shows "2.50".
-        Dim decQtyAllocated As Decimal = decQtyOnHand - decQtyAvaiable
+        Dim decQtyAllocated As Decimal = decQtyOnHand - decQtyAvailable
 
         lblStockCode.Text = strStockCode
         lblStockDesc.Text = strStockDescription

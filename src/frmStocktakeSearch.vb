@@ -116,7 +116,7 @@ Public Class frmStocktakeSearch
     Private Sub btnCreateNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateNew.Click
         Try
 
-            Dim strCustomerCode As String = ""
+            Dim strLocation As String = ""
             Dim strReference As String = ""
 
             Using newForm As New frmInputValue("Please enter the Reference for this Stocktake:", "")
@@ -127,7 +127,7 @@ Public Class frmStocktakeSearch
                     ' one value.
                     Dim dtCurrentDate As DateTime = DateTime.UtcNow
 
-                    Dim myID As Guid = clsDBStocktakes.Insert(g_strWarehouseID, strCustomerCode, strReference, True, False, False, dtCurrentDate, Nothing)
+                    Dim myID As Guid = clsDBStocktakes.Insert(g_strWarehouseID, strLocation, strReference, True, False, False, dtCurrentDate, Nothing)
 
                     Using stocktakeForm As New frmStocktakeDetails(myID, strReference, dtCurrentDate)
                         If stocktakeForm.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -162,9 +162,9 @@ Public Class frmStocktakeSearch
 
         ' CurrentRowIndex counts rows in the view, so the row is taken from DefaultView, not Rows.
         Dim row As DataRow = m_dtData.DefaultView(intSelectedRow).Row
-        Dim strID As Guid = CType(row.Item("ID"), Guid)
+        Dim guidID As Guid = CType(row.Item("ID"), Guid)
         ' The stocktake is only flagged inactive in the database; the row is kept there.
-        clsDBStocktakes.Update(strID, New SqlParameter("@IsActive", False))
+        clsDBStocktakes.Update(guidID, New SqlParameter("@IsActive", False))
         row.Delete()
         ' Deleted rows stay in Rows until changes are accepted, so the count comes from the view;
         ' e.g. 5 rows, one deleted, shows 4.
@@ -204,11 +204,11 @@ Public Class frmStocktakeSearch
         End If
 
         ' Indexes 1 to 3 follow the column order set in IniDataGridStyle.
-        Dim strID As Guid = CType(gridView(intSelectedRow, 1), Guid)
+        Dim guidID As Guid = CType(gridView(intSelectedRow, 1), Guid)
         Dim dtDate As DateTime = CType(gridView(intSelectedRow, 2), DateTime)
         Dim strReference As String = gridView(intSelectedRow, 3).ToString
 
-        Using newForm As New frmStocktakeDetails(strID, strReference, dtDate)
+        Using newForm As New frmStocktakeDetails(guidID, strReference, dtDate)
             If newForm.ShowDialog = Windows.Forms.DialogResult.OK Then
                 btnSearch_Click(Nothing, Nothing)
             End If
