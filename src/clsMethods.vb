@@ -73,8 +73,7 @@ Public Class clsMethods
     ''' </summary>
     Public Shared Function ParseInteger(ByVal strValue As String) As Integer
         Try
-            Dim intValue As Integer = Integer.Parse(strValue)
-            Return intValue
+            Return Integer.Parse(strValue)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -82,8 +81,7 @@ Public Class clsMethods
 
     Public Shared Function ParseLong(ByVal strValue As String) As Long
         Try
-            Dim lngValue As Long = Long.Parse(strValue)
-            Return lngValue
+            Return Long.Parse(strValue)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -91,8 +89,7 @@ Public Class clsMethods
 
     Public Shared Function ParseDecimal(ByVal strValue As String) As Decimal
         Try
-            Dim decValue As Decimal = Decimal.Parse(strValue)
-            Return decValue
+            Return Decimal.Parse(strValue)
         Catch ex As Exception
             Return Nothing
         End Try

@@ -19,7 +19,7 @@ Public Class clsSettings
     ''' <summary>
     ''' Stored as text. The default is "11".
     ''' </summary>
-    Public WarehouseID As String = CType(11, String)
+    Public WarehouseID As String = "11"
 
     Public DeviceName As String = "Device 1"
 

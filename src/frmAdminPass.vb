@@ -62,9 +62,6 @@ Public Class frmAdminPass
 
   Private Sub frmAdminPass_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-    Dim x As String = txtPassword.Location.X
-    Dim y As String = txtPassword.Location.Y
-
   End Sub
 
   Private m_strAdminPass As String

@@ -108,9 +108,6 @@ Public Class frmPOReceive
 
     Private Sub DoReceivingItem(ByVal selectedRow As DataRow)
         Dim intSelect As Integer = -1
-        Dim decQtyMe As Decimal = Nothing
-        Dim decReceivingQtyMe As Decimal = Nothing
-        Dim decRemainingQtyMe As Decimal = Nothing
         ' The index is taken before the dialog so the same row can be selected and scrolled to
         ' afterwards.
         intSelect = m_dtData.Rows.IndexOf(selectedRow)
@@ -125,7 +122,7 @@ Public Class frmPOReceive
         Dim strReceivingQty As String = ""
         Dim strRemainingQty As String = ""
         Dim strNotes As String = ""
-        Dim decQtyAllocated As String = ""
+        Dim strQtyAllocated As String = ""
         lngPOItemID = selectedRow("ID").ToString
         strStockDescription = selectedRow("StockDescription").ToString
         strLocation = selectedRow("Location").ToString
@@ -134,22 +131,18 @@ Public Class frmPOReceive
         strReceivingQty = selectedRow("ReceivingQty").ToString
         strRemainingQty = selectedRow("RemainingQty").ToString
         strNotes = selectedRow("Notes").ToString
-        decQtyAllocated = selectedRow("QtyAllocated").ToString
-
-        decQtyMe = clsMethods.ParseDecimal(strQuantity)
-        decRemainingQtyMe = clsMethods.ParseDecimal(strRemainingQty)
-        decReceivingQtyMe = clsMethods.ParseDecimal(strReceivingQty)
+        strQtyAllocated = selectedRow("QtyAllocated").ToString
 
         ' Quantity columns must be non-null here, because a null converts to "" and CDec("")
         ' throws.
         Using frmPOReceiveItem As New frmPOReceiveItem(m_strOrderNo, lngPOItemID, strStockCode, strStockBarcode, strStockDescription, _
                                                strLocation, CDec(strQuantity), CDec(strReceivedQty), CDec(strReceivingQty), _
-                                               CDec(strRemainingQty), strNotes, decQtyAllocated)
+                                               CDec(strRemainingQty), strNotes, strQtyAllocated)
             If frmPOReceiveItem.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' Only the in-memory row changes here. Nothing is written to the database until
                 ' Finish.
-                selectedRow("ReceivingQty") = CDec(frmPOReceiveItem.ReceivingQty)
-                selectedRow("RemainingQty") = CDec(frmPOReceiveItem.RemainingQty)
+                selectedRow("ReceivingQty") = frmPOReceiveItem.ReceivingQty
+                selectedRow("RemainingQty") = frmPOReceiveItem.RemainingQty
 
                 gridView.Select(intSelect)
                 gridView.ScrollToRow(intSelect)
@@ -158,7 +151,7 @@ Public Class frmPOReceive
         End Using
     End Sub
 
-    Private Sub LoadPurchaseOrdersDetails(ByVal intPOID As String)
+    Private Sub LoadPurchaseOrdersDetails(ByVal intPOID As Integer)
         m_dtData = clsDBPurchaseOrderDetails.GetPurchaseOrderDetails(intPOID)
         gridView.DataSource = m_dtData
 
@@ -397,7 +390,6 @@ Public Class frmPOReceive
                 ' a new running total.
                 For Each dr In arrNominalReceiving
                     Dim lngPOItemID As Long = -1
-                    Dim strProduct As String = ""
                     Dim decQty As Decimal = Nothing
                     Dim decReceivedQty As Decimal = Nothing
                     Dim decReceivingQty As Decimal = Nothing
@@ -405,7 +397,6 @@ Public Class frmPOReceive
                     Dim aryParams As List(Of SqlParameter)
 
                     lngPOItemID = dr.Item("ID")
-                    strProduct = dr.Item("StockDescription").ToString
                     decQty = dr.Item("Quantity")
                     decReceivedQty = dr.Item("ReceivedQty")
                     decReceivingQty = dr.Item("ReceivingQty")

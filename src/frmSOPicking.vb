@@ -217,7 +217,7 @@ Public Class frmSOPicking
 
     End Sub
 
-    Private Sub LoadSalesOrdersDetails(ByVal intSOID As String)
+    Private Sub LoadSalesOrdersDetails(ByVal intSOID As Integer)
         Dim intTotalRecord As Integer
 
         m_dtData = clsDBSalesOrderDetails.GetSalesOrderDetails(intSOID)

@@ -81,7 +81,6 @@ Public Class frmStockAdjustment
             If intCount > 1 Then
                 Using frm As New frmProductSearch(dt, strBarcode, True)
                     If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                        Me.lblStockCode.Text = strBarcode
                         Me.lblStockCode.Text = frm.ProductCode
                         Me.lblStockDesc.Text = frm.ProductDescription
 

@@ -5,7 +5,6 @@ Module mdlStartUp
 
     Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
     Dim strNameArray() As String = asm.FullName.Split(","c)
-    g_strAssemblyVersion = strNameArray(0)
     g_strAssemblyVersion = strNameArray(1)
     g_strAssemblyVersion = g_strAssemblyVersion.Replace("=", " ")
     g_strAssemblyVersion = g_strAssemblyVersion.Substring(0, g_strAssemblyVersion.LastIndexOf("."))
