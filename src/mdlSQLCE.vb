@@ -115,7 +115,7 @@ Module mdlSQLCE
   ''' shown, not thrown. The file check uses the global database path, even though the connection
   ''' string is passed in.
   ''' </summary>
-  Function SQLCEExecuteNonQuery(ByVal strSQL As String, g_strConnectionString As String) As Integer
+  Function SQLCEExecuteNonQuery(ByVal strSQL As String, strConnectionString As String) As Integer
 
     Dim intRows As Integer = 0
 
@@ -123,7 +123,7 @@ Module mdlSQLCE
 
       If File.Exists(g_strDatabaseFile) Then
 
-        Using sqlceConn As New SqlCeConnection(g_strConnectionString)
+        Using sqlceConn As New SqlCeConnection(strConnectionString)
 
           sqlceConn.Open()
 
@@ -294,7 +294,7 @@ Module mdlSQLCE
   ''' CreateDirectory does nothing if the folder already exists. The file check uses strNameAndPath,
   ''' but the engine creates the file named in the connection string.
   ''' </summary>
-  Public Sub SQLCECreateDatabase(ByVal strPath As String, ByVal strNameAndPath As String, g_strConnectionString As String)
+  Public Sub SQLCECreateDatabase(ByVal strPath As String, ByVal strNameAndPath As String, strConnectionString As String)
 
     Try
       If File.Exists(strNameAndPath) Then
@@ -304,7 +304,7 @@ Module mdlSQLCE
 
         'SqlCeEngine requires a connection string as an argument
         'for the constructor. 
-        Using en As SqlCeEngine = New SqlCeEngine(g_strConnectionString)
+        Using en As SqlCeEngine = New SqlCeEngine(strConnectionString)
           ' This creates the database. 
           en.CreateDatabase()
           en.Dispose()
@@ -320,7 +320,7 @@ Module mdlSQLCE
 
   End Sub
 
-  Function SQLCECheckTableExists(ByVal strTableName As String, g_strConnectionString As String) As Boolean
+  Function SQLCECheckTableExists(ByVal strTableName As String, strConnectionString As String) As Boolean
 
     Dim ds As DataSet = New DataSet()
     Try
@@ -346,21 +346,19 @@ Module mdlSQLCE
       MessageBox.Show(ex.Message)
     End Try
 
-    SQLCECheckTableExists = SQLCECheckTableExists
-
   End Function
 
   ''' <summary>
   ''' Removes every row but keeps the table itself.
   ''' </summary>
-  Sub SQLCEDeleteTableRecords(ByVal strTableName As String, g_strConnectionString As String)
+  Sub SQLCEDeleteTableRecords(ByVal strTableName As String, strConnectionString As String)
 
-    Dim Connection As New SqlCeConnection(g_strConnectionString)
+    Dim Connection As New SqlCeConnection(strConnectionString)
 
     Try
 
       Dim SqlDelete As String = "DELETE " & strTableName
-      SQLCEExecuteNonQuery(SqlDelete, g_strConnectionString)
+      SQLCEExecuteNonQuery(SqlDelete, strConnectionString)
 
     Catch ex As SqlCeException
 
@@ -371,22 +369,21 @@ Module mdlSQLCE
 
   End Sub
 
-  Sub SQLCEDropTable(ByVal strTable As String, g_strConnectionString As String)
+  Sub SQLCEDropTable(ByVal strTable As String, strConnectionString As String)
 
     Try
 
       ' Nothing happens when the file or the table is missing.
-      If File.Exists(g_strDatabaseFile) AndAlso SQLCECheckTableExists(strTable, g_strConnectionString) Then
+      If File.Exists(g_strDatabaseFile) AndAlso SQLCECheckTableExists(strTable, strConnectionString) Then
 
-        If (SQLCECheckTableExists(strTable, g_strConnectionString)) Then
+        If (SQLCECheckTableExists(strTable, strConnectionString)) Then
 
-          Dim Connection As New SqlCeConnection(g_strConnectionString)
+          Dim Connection As New SqlCeConnection(strConnectionString)
           Connection.Open()
 
           Dim SqlDrop As String = "DROP TABLE " & strTable
-          Dim strCommand As String = SqlDrop
 
-          Dim Command As New SqlCeCommand(strCommand, Connection)
+          Dim Command As New SqlCeCommand(SqlDrop, Connection)
 
           Command.CommandType = CommandType.Text
           Command.ExecuteNonQuery()
