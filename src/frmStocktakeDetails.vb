@@ -40,7 +40,7 @@ Public Class frmStocktakeDetails
             If dt.Rows.Count > 1 Then
                 Using frm As New frmProductSearch(dt, strBarcode, True)
                     If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                        CountItem(frm.ProductCode, strBarcode)
+                        CountItem(frm.ProductCode, strBarcode, dt)
                     End If
                 End Using
             ElseIf dt.Rows.Count = 1 Then
@@ -145,10 +145,11 @@ Public Class frmStocktakeDetails
 
     ''' <summary>
     ''' Counts one more of the item in this device's warehouse: a new line of 1 the first time,
-    ''' then one more on its line.
+    ''' then one more on its line. The item is the row of strStockCode in dtStocks, rows that
+    ''' GetStockMasters returned for this warehouse.
     ''' </summary>
-    Private Sub CountItem(ByVal strStockCode As String, ByVal strBarcode As String)
-        Dim drStocks() As DataRow = clsDBStockMasters.GetStockMasters(g_strWarehouseID, strStockCode).Select("StockCode='" & strStockCode.Replace("'", "''") & "'")
+    Private Sub CountItem(ByVal strStockCode As String, ByVal strBarcode As String, ByVal dtStocks As DataTable)
+        Dim drStocks() As DataRow = dtStocks.Select("StockCode='" & strStockCode.Replace("'", "''") & "'")
         If drStocks.Length = 0 Then
             MessageBox.Show("Unknown! This code does not exist.", "Error")
         Else
@@ -220,7 +221,7 @@ Public Class frmStocktakeDetails
             DisableScanner()
             Using frm As New frmProductSearch(True)
                 If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    CountItem(frm.ProductCode, frm.ProductEANCode)
+                    CountItem(frm.ProductCode, frm.ProductEANCode, clsDBStockMasters.GetStockMasters(g_strWarehouseID, frm.ProductCode))
                 End If
             End Using
         Catch ex As Exception
